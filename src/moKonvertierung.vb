@@ -1526,7 +1526,6 @@ Module moKonvertierung
         nr += 1 : dsBetr(nr) = "" ' C746_Beendigung_durch_Abschiebung_Tod
         nr += 1 : If betrFeld(407) = "1" Then dsBetr(nr) = "1"
         nr += 1 : dsBetr(nr) = "" ' C749_Nicht_erhoben
-        nr += 1 : dsBetr(nr) = "" ' Beendigung_oder_Auslagerung_in_Langzeittherapie
         nr += 1 : dsBetr(nr) = "" ' C7471_Beendigung_oder_Auslagerung_in_Langzeittherapie
 
         nr += 1 : If betrFeld(408) = "1" Then dsBetr(nr) = "1"
