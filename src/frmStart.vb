@@ -70,8 +70,8 @@ Public Class frmStart
         End If
 
         ' The targets are emptied before reading, so a source must not have the same path as a
-        ' target.
-        If tbQKern.Text = zKernDat Or tbQBetr.Text = zBetrDat Then
+        ' target. Paths are compared without regard to case, as Windows names files.
+        If LCase(tbQKern.Text) = LCase(zKernDat) Or LCase(tbQBetr.Text) = LCase(zBetrDat) Then
             MsgBox("Sollten Sie die 'alten' proBADO-DB-Dateien ins Programmverzeichnis dieses Programms kopiert haben, benennen Sie sie bitte um oder verschieben Sie sie in ein anderes Verzeichnis", vbOKCancel + vbQuestion + vbCritical, "proBADO_1to2")
             Exit Sub
         End If
@@ -107,6 +107,7 @@ Public Class frmStart
         objWriter.Close()
         objBetrWriter.Close()
 
+        Try
         Do While objReader.Peek <> -1
             aktKernDS = objReader.ReadLine
             aktKernID = getDSPara(aktKernDS, 1)
@@ -132,12 +133,14 @@ Public Class frmStart
             objBetrReader.Close()
             objBetrReader = New System.IO.StreamReader(qBetrDat, moMain.enc)
         Loop
-        ' close the reader
-        objBetrReader.Close()
-        objReader.Close()
+        Finally
+            ' close the reader, and hide the overlay, also when a record throws
+            objBetrReader.Close()
+            objReader.Close()
 
-        cmdBitteWarten.Visible = False
-        Me.Refresh()
+            cmdBitteWarten.Visible = False
+            Me.Refresh()
+        End Try
 
         MsgBox("Die Datenübernahme ist abgeschlossen" & Chr(13) & "Anzahl Datensätze in kernDat.txt: " & anzahlKern & Chr(13) & "Anzahl Datensätze in betrDat.txt: " & zaehlBetreuungen, vbOKOnly + vbInformation, "proBADO_1to2")
 

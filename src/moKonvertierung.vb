@@ -28,6 +28,7 @@ Module moKonvertierung
         ' at most one core line to what is already there.
         Dim fKern As New System.IO.StreamWriter(zKernDat, True, enc) ' 2.2.2016, Encoding enc ergänzt
         Dim fBetr As New System.IO.StreamWriter(zBetrDat, True, enc)
+        Try
 
         ' Index 0 of every array stays unused; fields are addressed from 1, matching the positions
         ' passed to getDSPara.
@@ -1433,9 +1434,9 @@ Module moKonvertierung
             Case "Heroin" : dsBetr(nr) = "Heroin"
             Case "nein" : dsBetr(nr) = "nicht substituiert"
         End Select
-        ' Runs after the Select, so it overrides it: whenever betrFeld(258) is empty the output is
-        ' "nicht erhoben", whatever betrFeld(248) holds.
-        If betrFeld(258) = "" Then dsBetr(nr) = "nicht erhoben"
+        ' Runs after the Select, so it overrides it: whenever the flag betrFeld(258) is "1" the
+        ' output is "nicht erhoben", whatever betrFeld(248) holds.
+        If betrFeld(258) = "1" Then dsBetr(nr) = "nicht erhoben"
 
         nr += 1
         ' C61_Substitutionsmittel_planung
@@ -1450,7 +1451,7 @@ Module moKonvertierung
             Case "nein" : dsBetr(nr) = "nicht substituiert"
         End Select
         ' Same override for the planned value, driven by betrFeld(259).
-        If betrFeld(259) = "" Then dsBetr(nr) = "nicht erhoben"
+        If betrFeld(259) = "1" Then dsBetr(nr) = "nicht erhoben"
 
         ' Leerfeld x4
         For i = 1 To 4
@@ -1558,10 +1559,13 @@ Module moKonvertierung
             s1 = s1 & Trennzeichen & dsBetr(i)
         Next
         fBetr.WriteLine(s1)
-        ' Closing flushes the buffered lines. The core file is opened and closed even when
-        ' isNeuerKernDS is False, which leaves its content unchanged.
-        fBetr.Close()
-        fKern.Close()
+        Finally
+            ' Closing flushes the buffered lines, and frees both files also when a record throws.
+            ' The core file is opened and closed even when isNeuerKernDS is False, which leaves its
+            ' content unchanged.
+            fBetr.Close()
+            fKern.Close()
+        End Try
 
     End Sub
 

@@ -38,6 +38,30 @@ Public Class ProgrammTests
         Return IO.File.ReadAllLines(datei, enc).Select(Function(z) Split(z, Trennzeichen)).ToArray()
     End Function
 
+    ' Shows the window, then points its targets back at the test's folder, and its sources at kern
+    ' and betr in the subfolder alt.
+    Private Function Fenster(ByVal kern As String, ByVal betr As String) As frmStart
+        Dim f As New frmStart
+        f.Show()
+        zKernDat = IO.Path.Combine(ordner, "KernDat.txt")
+        zBetrDat = IO.Path.Combine(ordner, "BetrDat.txt")
+        IO.Directory.CreateDirectory(IO.Path.Combine(ordner, "alt"))
+        f.tbQKern.Text = IO.Path.Combine(ordner, "alt", "kernDat.txt")
+        f.tbQBetr.Text = IO.Path.Combine(ordner, "alt", "betreuungenDat.txt")
+        IO.File.WriteAllText(f.tbQKern.Text, kern, enc)
+        IO.File.WriteAllText(f.tbQBetr.Text, betr, enc)
+        Return f
+    End Function
+
+    ' Starts the conversion and closes the message box that it shows.
+    Private Shared Sub Starte(ByVal f As frmStart)
+        Using t As New Windows.Forms.Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub() Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form).Where(Function(m) m.Modal).ToList().ForEach(Sub(m) m.Close())
+            t.Start()
+            f.cmdImportStarten.PerformClick()
+        End Using
+    End Sub
+
     <Fact>
     Sub Start_setzt_Titel_und_Zielpfade()
         Using f As New frmStart
@@ -76,11 +100,30 @@ Public Class ProgrammTests
         Assert.Equal("1", ergebnis(1)(1)(529))
     End Sub
 
+    ' The user may then mend the sources and start again.
     <Fact>
-    Sub Uebernahme_ohne_gueltige_ID_schreibt_nichts()
-        Assert.Throws(Of InvalidCastException)(Sub() Konvertiere(Satz(20, "1=abc"), Satz(418, "1=abc", "2=7")))
-        Assert.Equal(0L, New IO.FileInfo(zKernDat).Length)
-        Assert.Equal(0L, New IO.FileInfo(zBetrDat).Length)
+    Sub Uebernahme_ohne_gueltige_ID_schreibt_nichts_und_gibt_alles_frei()
+        Using f = Fenster(Satz(20, "1=abc"), Satz(418, "1=abc", "2=7"))
+            Assert.Throws(Of InvalidCastException)(Sub() f.cmdImportStarten.PerformClick())
+            Assert.Equal(0L, New IO.FileInfo(zKernDat).Length)
+            Assert.Equal(0L, New IO.FileInfo(zBetrDat).Length)
+            Assert.False(f.cmdBitteWarten.Visible)
+            IO.File.WriteAllText(f.tbQKern.Text, Satz(20, "1=42"), enc)
+            IO.File.WriteAllText(f.tbQBetr.Text, Satz(418, "1=42", "2=7"), enc)
+            Starte(f)
+            Assert.Single(Zeilen(zKernDat))
+        End Using
+    End Sub
+
+    ' Windows does not tell kernDat.txt from KernDat.txt.
+    <Fact>
+    Sub Quelle_mit_dem_Namen_eines_Ziels_wird_abgewiesen()
+        Using f = Fenster(Satz(20, "1=42"), Satz(418, "1=42", "2=7"))
+            f.tbQKern.Text = zKernDat.Replace("KernDat", "kernDat")
+            IO.File.WriteAllText(f.tbQKern.Text, Satz(20, "1=42"), enc)
+            Starte(f)
+            Assert.False(IO.File.Exists(zKernDat))
+        End Using
     End Sub
 
     ' datei 0 gives fields to the core record, 1 to the care record; feld is the output field.
@@ -96,6 +139,8 @@ Public Class ProgrammTests
     <InlineData(1, 447, "erheblich", "372=erheblich", "374=wenig")>
     <InlineData(1, 447, "gar nicht", "372=nicht erhoben", "374=gar nicht")>
     <InlineData(1, 447, "nicht erhoben", "372=nicht erhoben")>
+    <InlineData(1, 483, "Heroin", "248=Heroin")>
+    <InlineData(1, 483, "nicht erhoben", "248=Heroin", "258=1")>
     Sub Regeln_der_Umsetzung(ByVal datei As Integer, ByVal feld As Integer, ByVal erwartet As String, ByVal ParamArray felder() As String)
         Dim kern = Satz(20, If(datei = 0, felder, {}).Concat({"1=42"}).ToArray())
         Dim betr = Satz(418, If(datei = 1, felder, {}).Concat({"1=42", "2=7"}).ToArray())
