@@ -40,7 +40,6 @@ Module moKonvertierung
         ReDim dsKern(45) ' Neuer Datensatz
         ReDim dsBetr(530)
 
-        nr = 0
         For i = 1 To 20
             kernFeld(i) = getDSPara(kernDS, i)
         Next
