@@ -147,14 +147,14 @@ Public Class frmStart
     End Sub
 
     Private Function machKernIDFeld(ByVal aktKernID As String) As Boolean
-        Dim splitLen As Integer
+        Dim anzahlIDs As Integer
         Dim z As Integer
         Dim schonVorhanden As Boolean = False
         ' Index 0 stays unused. On the first call UBound is 0, so the search loop does not run and
         ' the ID goes straight into slot 1.
-        splitLen = UBound(importierteKernID)
+        anzahlIDs = UBound(importierteKernID)
 
-        For z = 1 To splitLen
+        For z = 1 To anzahlIDs
             If importierteKernID(z) = aktKernID Then
                 schonVorhanden = True
                 Exit For
@@ -166,10 +166,10 @@ Public Class frmStart
             machKernIDFeld = False
             Exit Function
         Else
-            splitLen = splitLen + 1
+            anzahlIDs = anzahlIDs + 1
             ' The list grows by one slot per new ID, and each lookup is a linear scan.
-            ReDim Preserve importierteKernID(splitLen)
-            importierteKernID(splitLen) = aktKernID
+            ReDim Preserve importierteKernID(anzahlIDs)
+            importierteKernID(anzahlIDs) = aktKernID
             machKernIDFeld = True
 
         End If
