@@ -142,7 +142,7 @@ Public Class frmStart
             Me.Refresh()
         End Try
 
-        MsgBox("Die Datenübernahme ist abgeschlossen" & Chr(13) & "Anzahl Datensätze in kernDat.txt: " & anzahlKern & Chr(13) & "Anzahl Datensätze in betrDat.txt: " & zaehlBetreuungen, vbOKOnly + vbInformation, "proBADO_1to2")
+        MsgBox("Die Datenübernahme ist abgeschlossen" & vbCr & "Anzahl Datensätze in kernDat.txt: " & anzahlKern & vbCr & "Anzahl Datensätze in betrDat.txt: " & zaehlBetreuungen, vbOKOnly + vbInformation, "proBADO_1to2")
 
     End Sub
 
