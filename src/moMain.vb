@@ -16,9 +16,10 @@ Module moMain
         Application.Run(New frmStart)
     End Sub
 
-    ' Field nr (from 1) of the line ds; a field past the end of the line is "".
+    ' Field nr (from 1) of the line ds; a field past the end of the line is "". The split stops
+    ' after field nr, as it is called once for each field of a 418-field line.
     Function getDSPara(ByVal ds As String, ByVal nr As Integer) As String
-        Dim felder() As String = Split(ds, Trennzeichen)
+        Dim felder() As String = Split(ds, Trennzeichen, nr + 1)
         If nr > felder.Length Then Return ""
         Return felder(nr - 1)
     End Function
